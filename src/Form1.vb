@@ -216,7 +216,7 @@ Public Class Form1
                 tmpBrg = tmpBrg.Remove(0, 1)
                 Debug.Print(tmpBrg)
             Next
-            If InStr(TextBox1.Text, " ", 1) Then
+            If InStr(TextBox1.Text, " ", CompareMethod.Text) Then
                 searchArray = TextBox1.Text.Split(" ")
             Else
                 searchArray(0) = TextBox1.Text
