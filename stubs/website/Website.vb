@@ -4,7 +4,7 @@
 ' Run: mono Website.exe PORT FOLDER
 Imports System.Net, System.Net.Sockets
 
-Public Module Website
+Public Module Server
     Const Site As String = "http://www.transport.example/stateaid/bridge/BridgeMAP/"
 
     Sub Main(ByVal args() As String)
