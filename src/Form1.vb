@@ -391,11 +391,12 @@ Public Class Form1
             If ServerInstall Then
                 My.Computer.FileSystem.CopyFile(sDir & "install.tmp", lDir & "install.tmp", True)
             Else
-                DownloadFTP("install.tmp", "install.tmp")
+                If Not DownloadFTP("install.tmp", "install.tmp") Then Throw New System.Net.WebException("Could not download " & website & "install.tmp.")
             End If
         Catch ex As Exception
             MsgBox("Installation failed!", MsgBoxStyle.Critical)
             ErrHandle(Err.Number, Err.Description)
+            Exit Sub
         End Try
 
         Shell(Application.StartupPath & "\update.bat")

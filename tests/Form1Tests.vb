@@ -212,20 +212,33 @@ Public Class Form1Tests
         Assert.Equal("2026-12-01 08:00:00", File.ReadAllText(Data & "lDate.dat"))
     End Sub
 
-    <Fact>
-    Public Sub Update_WritesScriptFetchesInstallerStartsInterpreterAndCloses()
-        StartSite()
-        Dim f As Form1 = Start()
-        Dim Interpreter As String = Data & "cmd.exe" 'notes what it was given
+    ' Runs UpdateApp from the website with a cmd.exe that notes what it was given in Data & "ran", closing the boxes it shows.
+    Private Sub Update(ByVal f As Form1)
+        Dim Interpreter As String = Data & "cmd.exe"
         File.WriteAllText(Interpreter, "#!/bin/sh" & vbLf & "echo ""$@"" > """ & Data & "ran""" & vbLf)
         Process.Start("chmod", "+x " & Interpreter).WaitForExit()
         Dim Path As String = Environment.GetEnvironmentVariable("PATH")
         Environment.SetEnvironmentVariable("PATH", Data & ":" & Path)
+        Dim Boxes As New Timer With {.Interval = 200}
+        AddHandler Boxes.Tick, Sub()
+                                   For Each Box As Form In Application.OpenForms.Cast(Of Form).Where(Function(w) Not TypeOf w Is Form1).ToArray()
+                                       Box.Close()
+                                   Next
+                               End Sub
+        Boxes.Start()
         Try
             Run(f, "UpdateApp", False)
         Finally
+            Boxes.Dispose()
             Environment.SetEnvironmentVariable("PATH", Path)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub Update_WritesScriptFetchesInstallerStartsInterpreterAndCloses()
+        StartSite()
+        Dim f As Form1 = Start()
+        Update(f)
         Dim Script As New StreamReader(GetType(Form1).Assembly.GetManifestResourceStream("BridgeMAP.update.txt"))
         Assert.Equal(Script.ReadToEnd(), File.ReadAllText(Application.StartupPath & "/update.bat"))
         File.Delete(Application.StartupPath & "/update.bat")
@@ -235,6 +248,17 @@ Public Class Form1Tests
             Threading.Thread.Sleep(50)
         Loop
         Assert.EndsWith("update.bat", File.ReadAllText(Data & "ran").Trim())
+        Assert.True(f.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub Update_InstallerNotFetched_InterpreterNotStarted()
+        StartSite()
+        File.Delete(Site & "install.tmp")
+        Dim f As Form1 = Start()
+        Update(f)
+        Threading.Thread.Sleep(1000)
+        Assert.False(File.Exists(Data & "ran"))
         Assert.True(f.IsDisposed)
     End Sub
 End Class
