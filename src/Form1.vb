@@ -63,8 +63,12 @@ Public Class Form1
                     Debug.Print("Error copying file from Server Connection")
                 End Try
             Else
-                sDataDate = Convert.ToDateTime(My.Computer.FileSystem.ReadAllText(sDir & "sDate.dat"))
-                lDataDate = Convert.ToDateTime(My.Computer.FileSystem.ReadAllText(lDir & "lDate.dat"))
+                Try
+                    sDataDate = Convert.ToDateTime(My.Computer.FileSystem.ReadAllText(sDir & "sDate.dat"))
+                    lDataDate = Convert.ToDateTime(My.Computer.FileSystem.ReadAllText(lDir & "lDate.dat"))
+                Catch ex As Exception
+                    Debug.Print("Error reading the date files")
+                End Try
                 'overwrite Local with Server if it's newer
                 If sDataDate > lDataDate Then
                     Try
@@ -340,6 +344,7 @@ Public Class Form1
                 Dim Assembly_1 As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
                 Dim Stream_1 As New System.IO.StreamReader(Assembly_1.GetManifestResourceStream("BridgeMAP.LATLON.txt"))
                 Line = Stream_1.ReadToEnd().Split(Environment.NewLine)
+                Stream_1.Close()
                 lDataDate = IO.File.GetLastWriteTime(Application.ExecutablePath)
             End If
         Catch ex As Exception
@@ -384,6 +389,7 @@ Public Class Form1
         Dim Assembly_1 As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim Stream_1 As New System.IO.StreamReader(Assembly_1.GetManifestResourceStream("BridgeMAP.update.txt"))
         Dim fileRead As String = Stream_1.ReadToEnd()
+        Stream_1.Close()
         My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\update.bat", fileRead, False)
 
         'copy down tmp install file from server - This is important in case they can see the server but don't have read access to the "Install" folder
@@ -474,6 +480,8 @@ Public Class Form1
                 MessageBox.Show("Error when attempting to download data from PrideRio server. " & vbNewLine & vbNewLine & "This error occurred even though an internet connection is available." _
                     , "Uh-oh...", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return False 'there was a problem downloading FTP file 
+            Finally
+                DataWebClient.Dispose()
             End Try
         Else
             DataWebClient.Dispose()
