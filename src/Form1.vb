@@ -492,7 +492,7 @@ Public Class Form1
         Dim InternetClient As System.Net.WebClient = New System.Net.WebClient()
         InternetClient.CachePolicy = New System.Net.Cache.RequestCachePolicy(System.Net.Cache.RequestCacheLevel.NoCacheNoStore)
         Try
-            iDataDate = Convert.ToDateTime(InternetClient.DownloadString("http://www.transport.example/stateaid/bridge/BridgeMAP/iDate.dat"))
+            iDataDate = Convert.ToDateTime(InternetClient.DownloadString(website & "iDate.dat"))
             InternetConnection = True
         Catch ex As Exception
             InternetConnection = False
