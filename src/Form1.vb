@@ -411,7 +411,7 @@ Public Class Form1
     End Sub
 
     Private Function ConvertLL(ByVal Num As String) As Double
-        Return CDbl(CDbl(Microsoft.VisualBasic.Left(Num, 2)) + CDbl(Microsoft.VisualBasic.Right(Microsoft.VisualBasic.Left(Num, 4), 2)) / 60 + ((CDbl(Num) - (CDbl(Microsoft.VisualBasic.Left(Num, 2)) * 10000) - (CDbl(Microsoft.VisualBasic.Right(Microsoft.VisualBasic.Left(Num, 4), 2)) * 100)) / 3600))
+        Return CDbl(Microsoft.VisualBasic.Left(Num, 2)) + CDbl(Microsoft.VisualBasic.Right(Microsoft.VisualBasic.Left(Num, 4), 2)) / 60 + ((CDbl(Num) - (CDbl(Microsoft.VisualBasic.Left(Num, 2)) * 10000) - (CDbl(Microsoft.VisualBasic.Right(Microsoft.VisualBasic.Left(Num, 4), 2)) * 100)) / 3600)
     End Function
 
     Private Sub ListBox1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ListBox1.MouseDown
