@@ -199,7 +199,7 @@ Public Class Form1
 
     Private Sub UpdateTxtBox()
         Dim BridgeSearch As Int64 = 1, FirstBridgePart As Int16, tmpBrg As String, searchArray(4) As String, SearchNum As Int64, brCnt, i As Int64
-        Dim buff As Integer = 0
+        Dim SpaceCount As Integer = 0
         ListBox1.Enabled = True
         ListBox1.Items.Clear()
         Button1.Enabled = False
@@ -216,7 +216,7 @@ Public Class Form1
         If Not TextBox1.Text = "" Then
             tmpBrg = TextBox1.Text
             For i = 0 To tmpBrg.Length - 1
-                If tmpBrg.StartsWith(" ") Then buff = buff + 1
+                If tmpBrg.StartsWith(" ") Then SpaceCount = SpaceCount + 1
                 tmpBrg = tmpBrg.Remove(0, 1)
                 Debug.Print(tmpBrg)
             Next
@@ -226,20 +226,20 @@ Public Class Form1
                 searchArray(0) = TextBox1.Text
                 searchArray(1) = ""
             End If
-            SearchNum = buff + 1
+            SearchNum = SpaceCount + 1
             ReDim Preserve searchArray(4) 'max of 5 keywords MAX
             For i = SearchNum To 4
                 searchArray(i) = ""
             Next
             ReDim BrLATLON(2, 0)
             For i = 0 To UBound(BrArray)
-                'If buff,0 = 0 then search entire line (brg,name,etc), buff=1 signifies that first space was found in input search: search second substring (name,loc,county etc),
+                'If SpaceCount = 0 then search entire line (brg,name,etc), SpaceCount=1 signifies that first space was found in input search: search second substring (name,loc,county etc),
                 'else search third column (Location Description) for substring
-                If (buff = 0 And InStr(TempBrArray(i, 0).ToUpper, TextBox1.Text.ToUpper, CompareMethod.Text) <> 0) Or _
-                (buff = 1 And (InStr(TempBrArray(i, 0).ToUpper, searchArray(0).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(1).ToUpper, CompareMethod.Text) <> 0)) Or _
-                (buff = 2 And (InStr(TempBrArray(i, 0).ToUpper, searchArray(0).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(1).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(2).ToUpper, CompareMethod.Text) <> 0)) Or _
-                (buff = 3 And (InStr(TempBrArray(i, 0).ToUpper, searchArray(0).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(1).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(2).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(3).ToUpper, CompareMethod.Text) <> 0)) Or _
-                (buff >= 4 And (InStr(TempBrArray(i, 0).ToUpper, searchArray(0).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(1).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(2).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(3).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(4).ToUpper, CompareMethod.Text) <> 0)) Then
+                If (SpaceCount = 0 And InStr(TempBrArray(i, 0).ToUpper, TextBox1.Text.ToUpper, CompareMethod.Text) <> 0) Or _
+                (SpaceCount = 1 And (InStr(TempBrArray(i, 0).ToUpper, searchArray(0).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(1).ToUpper, CompareMethod.Text) <> 0)) Or _
+                (SpaceCount = 2 And (InStr(TempBrArray(i, 0).ToUpper, searchArray(0).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(1).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(2).ToUpper, CompareMethod.Text) <> 0)) Or _
+                (SpaceCount = 3 And (InStr(TempBrArray(i, 0).ToUpper, searchArray(0).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(1).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(2).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(3).ToUpper, CompareMethod.Text) <> 0)) Or _
+                (SpaceCount >= 4 And (InStr(TempBrArray(i, 0).ToUpper, searchArray(0).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(1).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(2).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(3).ToUpper, CompareMethod.Text) <> 0 And InStr(TempBrArray(i, 0).ToUpper, searchArray(4).ToUpper, CompareMethod.Text) <> 0)) Then
                     ReDim Preserve BrLATLON(2, BridgeSearch)
                     ReDim Preserve BrMatches(BridgeSearch)
                     'add to TXT
