@@ -523,22 +523,22 @@ Public Class Form1
         ListBox1.SelectedValue = ""
     End Sub
 
-    Private Sub WritePrefFile() 'buttonList
-        Dim Button(2) As String
-        Button(0) = 0
-        Button(1) = 0
-        Button(2) = 0
-        Button(0) = ListBox2.SelectedIndex
+    Private Sub WritePrefFile()
+        Dim Pref(2) As String
+        Pref(0) = 0
+        Pref(1) = 0
+        Pref(2) = 0
+        Pref(0) = ListBox2.SelectedIndex
         If RadioButton2.Checked Then 'inv
-            Button(1) = 1
+            Pref(1) = 1
         ElseIf RadioButton3.Checked Then 'insp
-            Button(1) = 2
+            Pref(1) = 2
         End If
         If RadioButton5.Checked Then
-            Button(2) = 1
+            Pref(2) = 1
         End If
         Try
-            My.Computer.FileSystem.WriteAllText(lDir & "p.dat", Button(0) & "," & Button(1) & "," & Button(2), False)
+            My.Computer.FileSystem.WriteAllText(lDir & "p.dat", Pref(0) & "," & Pref(1) & "," & Pref(2), False)
         Catch ex As Exception
             ErrHandle(Err.Number, Err.Description)
         End Try
