@@ -341,10 +341,10 @@ Public Class Form1
                     lDataDate = IO.File.GetLastWriteTime(lDir & "LATLON.txt")
                 End If
             Else 'Create a local copy from the embedded file
-                Dim Assembly_1 As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-                Dim Stream_1 As New System.IO.StreamReader(Assembly_1.GetManifestResourceStream("BridgeMAP.LATLON.txt"))
-                Line = Stream_1.ReadToEnd().Split(Environment.NewLine)
-                Stream_1.Close()
+                Dim ExecutingAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
+                Dim ResourceStream As New System.IO.StreamReader(ExecutingAssembly.GetManifestResourceStream("BridgeMAP.LATLON.txt"))
+                Line = ResourceStream.ReadToEnd().Split(Environment.NewLine)
+                ResourceStream.Close()
                 lDataDate = IO.File.GetLastWriteTime(Application.ExecutablePath)
             End If
         Catch ex As Exception
@@ -386,10 +386,10 @@ Public Class Form1
 
     Private Sub UpdateApp(ByVal ServerInstall As Boolean)
         'Copy Update batch file out to local and execute.
-        Dim Assembly_1 As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-        Dim Stream_1 As New System.IO.StreamReader(Assembly_1.GetManifestResourceStream("BridgeMAP.update.txt"))
-        Dim fileRead As String = Stream_1.ReadToEnd()
-        Stream_1.Close()
+        Dim ExecutingAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
+        Dim ResourceStream As New System.IO.StreamReader(ExecutingAssembly.GetManifestResourceStream("BridgeMAP.update.txt"))
+        Dim fileRead As String = ResourceStream.ReadToEnd()
+        ResourceStream.Close()
         My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\update.bat", fileRead, False)
 
         'copy down tmp install file from server - This is important in case they can see the server but don't have read access to the "Install" folder
@@ -576,17 +576,17 @@ Public Class Form1
 #Region "Settings Button"
 
     Private Sub activateSettings()
-        Dim Assembly_1 As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-        Dim Stream_1 As System.IO.Stream
+        Dim ExecutingAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
+        Dim ResourceStream As System.IO.Stream
         If Panel1.Visible = False Then
-            Stream_1 = Assembly_1.GetManifestResourceStream("BridgeMAP.grey_gear_spin.gif")
-            ToolStripDropDownButton2.Image = System.Drawing.Image.FromStream(Stream_1)
+            ResourceStream = ExecutingAssembly.GetManifestResourceStream("BridgeMAP.grey_gear_spin.gif")
+            ToolStripDropDownButton2.Image = System.Drawing.Image.FromStream(ResourceStream)
             Panel1.Visible = True
             StatusHolder = ToolStripStatusLabel1.Text
             ToolStripStatusLabel1.Text = "Click the gear to go back to the main screen."
         Else
-            Stream_1 = Assembly_1.GetManifestResourceStream("BridgeMAP.grey_gear_nospin.png")
-            ToolStripDropDownButton2.Image = System.Drawing.Image.FromStream(Stream_1)
+            ResourceStream = ExecutingAssembly.GetManifestResourceStream("BridgeMAP.grey_gear_nospin.png")
+            ToolStripDropDownButton2.Image = System.Drawing.Image.FromStream(ResourceStream)
             Panel1.Visible = False
             ToolStripStatusLabel1.Text = StatusHolder
         End If
